@@ -9,7 +9,7 @@ Public KEY() As Byte={ &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0 _
 Public IV() As Byte= { &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0}
 
 'DB NULL回避
-Function GetDbNull(ByRef objData As Object, ByVal objDef As Object, Optional ByVal strFMT As String = "", Optional ByVal blnTrim As Boolean = True) As Object
+Function GetDbNull(ByRef objData As Object, Optional ByVal objDef As Object = "", Optional ByVal strFMT As String = "", Optional ByVal blnTrim As Boolean = True) As Object
     ' A DBNull value always returns objDef unchanged, with no format or trim applied.
     If IsDBNull(objData) Then
         GetDbNull = objDef

@@ -90,12 +90,12 @@ Public Class frmLOGIN
         Application.DoEvents()
         Try
             ' SQL Server Browser listens on UDP port 1434, and the single byte 2 asks every
-            ' instance on the subnet to reply. The 1000 ms receive timeout is what ends the loop
-            ' below.
+            ' instance at My.Settings.BrowserAddress to reply. The 1000 ms receive timeout is
+            ' what ends the loop below.
             Using udpClient As UdpClient = New UdpClient()
                 Dim sendBytes As Byte() = {2}
                 udpClient.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReceiveTimeout, 1000)
-                udpClient.Send(sendBytes, 1, System.Net.IPAddress.Broadcast.ToString(), 1434)
+                udpClient.Send(sendBytes, 1, My.Settings.BrowserAddress, 1434)
 
 
                 Dim responseEndPoint As IPEndPoint = New IPEndPoint(IPAddress.Any, 0)

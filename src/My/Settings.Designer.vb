@@ -270,6 +270,18 @@ Namespace My
                 Me("DOC最終デバイス") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1")>  _
+        Public Property BrowserAddress() As String
+            Get
+                Return CType(Me("BrowserAddress"),String)
+            End Get
+            Set
+                Me("BrowserAddress") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
