@@ -10,14 +10,20 @@ Public Class Dialogs
 
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly fileName As String
+    Private done As Boolean
     Private WithEvents timer As New Timer With {.Interval = 100}
 
     Public Sub New(Optional fileName As String = Nothing)
         Me.fileName = fileName
+        ' Takes in a quit message that SQLTool終了 (Application.Exit) may have left for this thread,
+        ' which would end the next dialog at once.
+        Application.DoEvents()
         timer.Start()
     End Sub
 
     Private Sub Answer(sender As Object, e As EventArgs) Handles timer.Tick
+        ' Mono may still tick a timer whose thread's message loop has ended.
+        If done Then Return
         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
             Select Case f.GetType().Name
                 Case "MessageBoxForm"
@@ -31,6 +37,7 @@ Public Class Dialogs
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        done = True
         timer.Dispose()
     End Sub
 End Class

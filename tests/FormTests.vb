@@ -221,17 +221,24 @@ Public Class FormTests
         IO.File.Delete(file)
     End Sub
 
+    ' On a thread of its own, so that the end of its message loop leaves the other tests' alone.
     <Fact>
     Public Sub SQLTool終了_closes_the_open_windows()
         SignIn(Server2005)
-        Using d As New Dialogs
-            Using main As New Form1
-                main.フィールド検索ToolStripMenuItem.PerformClick()
-                main.ビュー情報取得ToolStripMenuItem.PerformClick()
-                Assert.Equal(2, Application.OpenForms.OfType(Of frmField)().Count() + Application.OpenForms.OfType(Of frmVIEW)().Count())
-                main.SQLTool終了ToolStripMenuItem.PerformClick()
-                Assert.Equal(0, Application.OpenForms.Count)
-            End Using
-        End Using
+        Dim opened = -1, left = -1
+        Dim t As New Threading.Thread(
+            Sub()
+                Using d As New Dialogs, main As New Form1
+                    main.フィールド検索ToolStripMenuItem.PerformClick()
+                    main.ビュー情報取得ToolStripMenuItem.PerformClick()
+                    opened = Application.OpenForms.OfType(Of frmField)().Count() + Application.OpenForms.OfType(Of frmVIEW)().Count()
+                    main.SQLTool終了ToolStripMenuItem.PerformClick()
+                    left = Application.OpenForms.Count
+                End Using
+            End Sub)
+        t.Start()
+        t.Join()
+        Assert.Equal(2, opened)
+        Assert.Equal(0, left)
     End Sub
 End Class
