@@ -56,6 +56,13 @@ Public Class FormTests
             f.opt認証1.Checked = True
             f.btnChk.PerformClick()
             Assert.Equal("接続が成功しました。", d.Messages.Last())
+            ' Without a Kerberos ticket (as after kdestroy), Windows sign-in shows SqlClient's error.
+            Dim cache = Environment.GetEnvironmentVariable("KRB5CCNAME")
+            Data.SqlClient.SqlConnection.ClearAllPools()
+            Environment.SetEnvironmentVariable("KRB5CCNAME", "FILE:/nonexistent/krb5cc")
+            f.btnChk.PerformClick()
+            Environment.SetEnvironmentVariable("KRB5CCNAME", cache)
+            Assert.Contains("Kerberos", d.Messages.Last())
 
             f.opt認証2.Checked = True
             f.btnOK.PerformClick()
