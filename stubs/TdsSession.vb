@@ -216,7 +216,7 @@ Public Class TdsSession
     ' ---- requests ----
 
     ' RPC: sp_executesql (procedure id 10 or by name) with the statement, the declarations and
-    ' the NVARCHAR (or INTN) parameters.
+    ' the NVARCHAR parameters.
     Private Function Rpc(msg As Byte()) As Byte()
         Dim r As New Reader(msg, HeadersLength(msg))
         Dim nameLen = r.U16()

@@ -134,45 +134,30 @@ Public Class Reader
         Return Encoding.Unicode.GetString(data, pos - n * 2, n * 2)
     End Function
 
-    ' A parameter's TYPE_INFO and value: NVARCHAR/NCHAR (also PLP), VARCHAR/CHAR and INTN.
+    ' A parameter's TYPE_INFO and value: NVARCHAR, as AddWithValue sends strings (PLP beyond
+    ' 4000 characters).
     Public Function Value() As Object
         Dim type = B()
-        Select Case type
-            Case &H26
-                B()
-                Dim n = B()
-                pos += n
-                Select Case n
-                    Case 0 : Return Nothing
-                    Case 1 : Return CInt(data(pos - 1))
-                    Case 2 : Return CInt(BitConverter.ToInt16(data, pos - 2))
-                    Case 4 : Return BitConverter.ToInt32(data, pos - 4)
-                    Case Else : Return BitConverter.ToInt64(data, pos - 8)
-                End Select
-            Case &HE7, &HEF, &HA7, &HAF
-                Dim enc = If(type = &HE7 OrElse type = &HEF, Encoding.Unicode, Encoding.Latin1)
-                Dim max = U16()
-                pos += 5
-                If max <> &HFFFF Then
-                    Dim n = U16()
-                    If n = &HFFFF Then Return Nothing
-                    pos += n
-                    Return enc.GetString(data, pos - n, n)
-                End If
-                Dim total = BitConverter.ToInt64(data, pos)
-                pos += 8
-                If total = -1 Then Return Nothing
-                Dim ms As New MemoryStream
-                Do
-                    Dim chunk = BitConverter.ToInt32(data, pos)
-                    pos += 4
-                    If chunk = 0 Then Exit Do
-                    ms.Write(data, pos, chunk)
-                    pos += chunk
-                Loop
-                Return enc.GetString(ms.ToArray())
-            Case Else
-                Throw New NotSupportedException("parameter type 0x" & Hex(type))
-        End Select
+        If type <> &HE7 Then Throw New NotSupportedException("parameter type 0x" & Hex(type))
+        Dim max = U16()
+        pos += 5
+        If max <> &HFFFF Then
+            Dim n = U16()
+            If n = &HFFFF Then Return Nothing
+            pos += n
+            Return Encoding.Unicode.GetString(data, pos - n, n)
+        End If
+        Dim total = BitConverter.ToInt64(data, pos)
+        pos += 8
+        If total = -1 Then Return Nothing
+        Dim ms As New MemoryStream
+        Do
+            Dim chunk = BitConverter.ToInt32(data, pos)
+            pos += 4
+            If chunk = 0 Then Exit Do
+            ms.Write(data, pos, chunk)
+            pos += chunk
+        Loop
+        Return Encoding.Unicode.GetString(ms.ToArray())
     End Function
 End Class
