@@ -723,8 +723,9 @@ Public Class frmDOC
                         ' nvarchar(50) has max_length 100 and shows 50. The -1 of an nvarchar(max)
                         ' column is not halved and shows as -1.
                         sqlTXT += " CAST(CASE WHEN baset.name IN (N'nchar', N'nvarchar') AND clmns.max_length <> -1 THEN clmns.max_length/2 ELSE clmns.max_length END AS int) AS [FLDSIZE],"
-                        ' 1 when the joins to sys.indexes and sys.index_columns find a match for
-                        ' this column, else 0. This drives the fill of the number cell.
+                        ' 1 when the joins to the primary key's sys.indexes row and its
+                        ' sys.index_columns find this column, else 0. This drives the fill of the
+                        ' number cell.
                         sqlTXT += " (CASE WHEN ind_c.object_id IS NULL THEN 0 ELSE 1 END) AS キー,"
                         ' Cast to tinyint so both branches give 0 or 1 for the check-mark test.
                         sqlTXT += " CAST(clmns.is_nullable AS tinyint) AS NULL許可,"
@@ -750,8 +751,8 @@ Public Class frmDOC
                         ' printed as is.
                         sqlTXT += " left outer join sys.default_constraints defCst on defCst.parent_object_id = clmns.object_id"
                         sqlTXT += "     and defCst.parent_column_id = clmns.column_id "
-                        sqlTXT += " left outer join sys.indexes ind ON ind.object_id = tbl.object_id "
-                        sqlTXT += " left outer join sys.index_columns ind_c on ind_c.object_id = ind.object_id and ind_c.index_id = ind.index_id and ind_c.index_column_id = clmns.column_id"
+                        sqlTXT += " left outer join sys.indexes ind ON ind.object_id = tbl.object_id and ind.is_primary_key = 1 "
+                        sqlTXT += " left outer join sys.index_columns ind_c on ind_c.object_id = ind.object_id and ind_c.index_id = ind.index_id and ind_c.column_id = clmns.column_id"
                         sqlTXT += "  WHERE"
                         sqlTXT += "  tbl.name = @TBL AND "
                         sqlTXT += "  (CAST("

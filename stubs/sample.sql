@@ -1,12 +1,14 @@
 -- Part of the SQL Server stand-in (stubs/) for SQLtool2005: the sample database.
 -- Run as a superuser in database sample (created from template1 with catalog.sql).
+-- The key is not the first column, and a second index stands beside it.
 CREATE TABLE customer (
-  customer_id int PRIMARY KEY,
   name varchar(50) NOT NULL,
+  customer_id int PRIMARY KEY,
   rank char(3) DEFAULT 'abc',
   points int NOT NULL DEFAULT 0,
   created timestamp DEFAULT now()
 );
+CREATE INDEX customer_name ON customer (name);
 COMMENT ON TABLE customer IS 'Customers';
 COMMENT ON COLUMN customer.name IS 'Customer name';
 COMMENT ON COLUMN customer.rank IS 'Rank code';

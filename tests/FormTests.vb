@@ -200,9 +200,11 @@ Public Class FormTests
         Assert.Equal("　", byName("points")(4))
         Assert.Contains("abc", byName("rank")(6))
         Assert.Contains("0", byName("points")(6))
-        Dim keyFill = Function(name As String) xml.Descendants(w + "tr").Skip(1).First(Function(tr) tr.Descendants(w + "t").Any(Function(t) t.Value = name)).Descendants(w + "shd").First().Attribute(w + "fill").Value
-        Assert.Equal("FF99CC", keyFill("customer_id"))
-        Assert.Equal("auto", keyFill("name"))
+        ' Each column once (ToDictionary above), and the key alone coloured: customer's key is its
+        ' second column, and the table has a second index.
+        Dim byFill = xml.Descendants(w + "tr").Skip(1).ToLookup(Function(tr) tr.Descendants(w + "shd").First().Attribute(w + "fill").Value, Function(tr) tr.Elements(w + "tc").ElementAt(1).Value)
+        Assert.Equal({"customer_id"}, byFill("FF99CC"))
+        Assert.Equal(4, byFill("auto").Count())
     End Sub
 
     <Fact>
