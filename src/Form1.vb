@@ -7,6 +7,9 @@ Public Class Form1
     Private Sub SQLTool終了ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SQLTool終了ToolStripMenuItem.Click
         ' Application.Exit closes every open form and ends the message loop, not just this
         ' launcher.
+        ' Hidden first: Mono finalizes a visible NotifyIcon at shutdown and removes it from the
+        ' tray over the closed X connection, which hangs or crashes the ending process.
+        NotifyIcon1.Visible = False
         Application.Exit()
     End Sub
 

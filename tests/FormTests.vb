@@ -39,6 +39,9 @@ Public Class FormTests
     Public Sub 接続設定_lists_instances_checks_sign_in_and_stores_settings()
         Using d As New Dialogs
             Settings.認証 = 2
+            ' As an exit and a new start do.
+            Settings.Save()
+            Settings.Reload()
             Dim f = Open(Of frmLOGIN)(Function(m) m.接続ToolStripMenuItem)
             Dim found = f.cboSQLServer.Items.Cast(Of frmLOGIN.SQLComboItem)().ToDictionary(Function(i) i.ServerName, Function(i) i.Version)
             Assert.StartsWith("9.", found(Server2005))
@@ -234,7 +237,7 @@ Public Class FormTests
     <Fact>
     Public Sub SQLTool終了_closes_the_open_windows()
         SignIn(Server2005)
-        Dim opened = -1, left = -1
+        Dim opened = -1, left = -1, iconShown = True
         Dim t As New Threading.Thread(
             Sub()
                 Using d As New Dialogs, main As New Form1
@@ -243,11 +246,14 @@ Public Class FormTests
                     opened = Application.OpenForms.OfType(Of frmField)().Count() + Application.OpenForms.OfType(Of frmVIEW)().Count()
                     main.SQLTool終了ToolStripMenuItem.PerformClick()
                     left = Application.OpenForms.Count
+                    iconShown = main.NotifyIcon1.Visible
                 End Using
             End Sub)
         t.Start()
         t.Join()
         Assert.Equal(2, opened)
         Assert.Equal(0, left)
+        ' A visible icon left at exit hangs or crashes the ending process under Mono.
+        Assert.False(iconShown)
     End Sub
 End Class

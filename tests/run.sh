@@ -13,7 +13,7 @@ running=
 [ -f /tmp/sqltool-standin/standin.pid ] && kill -0 "$(cat /tmp/sqltool-standin/standin.pid)" 2>/dev/null && running=1
 [ -n "$running" ] || "$top/stubs/start.sh" >/dev/null || { echo "the stand-in did not start"; exit 1; }
 . /tmp/sqltool-standin/env
-export MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled
+export MONO_IOMAP=all
 dotnet test "$top/tests/SQLtool2005.Tests.vbproj" "$@"
 rc=$?
 [ -n "$running" ] || "$top/stubs/stop.sh"

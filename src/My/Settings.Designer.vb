@@ -271,16 +271,15 @@ Namespace My
             End Set
         End Property
         
-        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+        ' Application-scoped: Mono saves a user-scoped setting that was never assigned as empty,
+        ' whatever its default, and reads "" back on the next start.
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1")>  _
-        Public Property BrowserAddress() As String
+        Public ReadOnly Property BrowserAddress() As String
             Get
                 Return CType(Me("BrowserAddress"),String)
             End Get
-            Set
-                Me("BrowserAddress") = value
-            End Set
         End Property
     End Class
 End Namespace
