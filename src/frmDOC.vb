@@ -191,6 +191,25 @@ Public Class frmDOC
         Next i
     End Sub
 
+    ' Mono's check box cell ignores TrueValue/FalseValue: a click toggles from, and stores, a
+    ' Boolean, and a LightStatus value paints as no tick. So a click on the tick cell flips the
+    ' LightStatus value here (the edit holds the click until then on both runtimes), and the
+    ' glyph is drawn from it.
+    Private Sub dv_CellContentClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dv.CellContentClick
+        If e.ColumnIndex <> 0 OrElse e.RowIndex < 0 Then Exit Sub
+        Dim ticked As Boolean = (Me.dv(0, e.RowIndex).Value = LightStatus.TurnedOn)
+        Me.dv.CancelEdit()
+        Me.dv(0, e.RowIndex).Value = If(ticked, LightStatus.TurnedOff, LightStatus.TurnedOn)
+    End Sub
+
+    Private Sub dv_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs) Handles dv.CellPainting
+        If e.ColumnIndex <> 0 OrElse e.RowIndex < 0 OrElse Not TypeOf e.Value Is LightStatus Then Exit Sub
+        e.Paint(e.CellBounds, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground)
+        CheckBoxRenderer.DrawCheckBox(e.Graphics, New Point(e.CellBounds.X + (e.CellBounds.Width - 13) \ 2, e.CellBounds.Y + (e.CellBounds.Height - 13) \ 2),
+            If(e.Value = LightStatus.TurnedOn, VisualStyles.CheckBoxState.CheckedNormal, VisualStyles.CheckBoxState.UncheckedNormal))
+        e.Handled = True
+    End Sub
+
     ''' <summary>
     ''' Checks that a database and at least one table are chosen and builds the Word 2003 XML in
     ''' four string builders. It then writes them to the file the user picks.

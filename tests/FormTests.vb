@@ -35,6 +35,15 @@ Public Class FormTests
         Return c.Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
     End Function
 
+    ' A left click in the middle of a grid cell, as the window gets it from the display.
+    Private Shared Sub ClickCell(grid As DataGridView, column As Integer, row As Integer)
+        Dim r = grid.GetCellDisplayRectangle(column, row, False)
+        Dim at = New IntPtr((r.Y + r.Height \ 2) << 16 Or (r.X + r.Width \ 2))
+        Dim wndProc = GetType(DataGridView).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        wndProc.Invoke(grid, {Message.Create(grid.Handle, &H201, New IntPtr(1), at)}) ' WM_LBUTTONDOWN
+        wndProc.Invoke(grid, {Message.Create(grid.Handle, &H202, IntPtr.Zero, at)}) ' WM_LBUTTONUP
+    End Sub
+
     <Fact>
     Public Sub 接続設定_lists_instances_checks_sign_in_and_stores_settings()
         Using d As New Dialogs
@@ -181,7 +190,11 @@ Public Class FormTests
             f.btnKai.PerformClick()
             Assert.All(rows.Values, Sub(r) Assert.Equal(frmDOC.LightStatus.TurnedOff, r.Cells(0).Value))
 
-            rows("customer").Cells(0).Value = frmDOC.LightStatus.TurnedOn
+            ' Ticked by a click; orders is ticked and unticked again.
+            ClickCell(f.dv, 0, rows("customer").Index)
+            ClickCell(f.dv, 0, rows("orders").Index)
+            ClickCell(f.dv, 0, rows("orders").Index)
+            Assert.Equal(frmDOC.LightStatus.TurnedOn, rows("customer").Cells(0).Value)
             f.btnDOC.PerformClick()
             f.Close()
         End Using
