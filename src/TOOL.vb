@@ -118,11 +118,12 @@ Sub 保存(ByVal txt As System.Windows.Forms.TextBox)
         'ファイルを書き込みのために開く
         Try
             ' False overwrites an existing file rather than appending to it.
-            Dim sr As New System.IO.StreamWriter(sfd.FileName, False)
-            '内容をすべて書き込む
-            sr.Write(txt.Text)
-            '閉じる
-            sr.Close()
+            Using sr As New System.IO.StreamWriter(sfd.FileName, False)
+                '内容をすべて書き込む
+                sr.Write(txt.Text)
+                '閉じる
+                sr.Close()
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
@@ -151,9 +152,10 @@ Sub 開く(ByRef txt As System.Windows.Forms.TextBox)
         Try
 
             ' The whole file replaces the text box content, so unsaved edits are lost.
-            Dim sr As New System.IO.StreamReader(ofd.FileName)
-            txt.Text = sr.ReadToEnd()
-            sr.Close()
+            Using sr As New System.IO.StreamReader(ofd.FileName)
+                txt.Text = sr.ReadToEnd()
+                sr.Close()
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try

@@ -31,8 +31,9 @@ Public Class classDB
             Case 認証.SQL認証
                 SB = SB & "SERVER=" & SQLServer & ";"
                 SB = SB & "Database=" & DATABASE & ";"
-                SB = SB & "User ID=" & USER & ";"
-                SB = SB & "password=" & PASS & ";"
+                ' Quoted (with inner quotes doubled), so that a ; or = in them stays part of the value.
+                SB = SB & "User ID=""" & Replace(USER, """", """""") & """;"
+                SB = SB & "password=""" & Replace(PASS, """", """""") & """;"
         End Select
         Return SB
     End Function

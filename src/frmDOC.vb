@@ -161,8 +161,8 @@ Public Class frmDOC
                             ' Only the tick cell is editable; the other columns are read-only.
                             .Rows(.RowCount - 1).Cells(0).ReadOnly = False
                             .Rows(.RowCount - 1).Cells(1).Value = TOOL.GetDbNull(dr.Item("name"), "", "", True)
-                            .Rows(.RowCount - 1).Cells(2).Value = TOOL.GetDbNull(dr.Item("create_date"), "yyyy/MM/dd hh:mm:ss", "", True)
-                            .Rows(.RowCount - 1).Cells(3).Value = TOOL.GetDbNull(dr.Item("modify_date"), "yyyy/MM/dd hh:mm:ss", "", True)
+                            .Rows(.RowCount - 1).Cells(2).Value = TOOL.GetDbNull(dr.Item("create_date"), "yyyy/MM/dd HH:mm:ss", "", True)
+                            .Rows(.RowCount - 1).Cells(3).Value = TOOL.GetDbNull(dr.Item("modify_date"), "yyyy/MM/dd HH:mm:ss", "", True)
                             .Rows(.RowCount - 1).Cells(4).Value = TOOL.GetDbNull(dr.Item("Description"), "", "", True)
                         End With
                     End While
@@ -261,14 +261,15 @@ Public Class frmDOC
         sb.Append(" xml:space=""preserve"">")
         sb.Append("<w:ignoreElements w:val=""http://schemas.microsoft.com/office/word/2003/wordml/sp2""/>")
         sb.Append("<o:DocumentProperties>")
-        sb.Append("<o:Title>" & Me.cboDB.Text & "</o:Title>")
-        sb.Append("<o:Author>" & My.User.Name & "</o:Author>")
-        sb.Append("<o:LastAuthor>" & My.User.Name & "</o:LastAuthor>")
+        ' Names and descriptions are escaped (& < > " '), so that they stay text in the XML.
+        sb.Append("<o:Title>" & System.Security.SecurityElement.Escape(Me.cboDB.Text) & "</o:Title>")
+        sb.Append("<o:Author>" & System.Security.SecurityElement.Escape(My.User.Name) & "</o:Author>")
+        sb.Append("<o:LastAuthor>" & System.Security.SecurityElement.Escape(My.User.Name) & "</o:LastAuthor>")
         sb.Append("<o:Revision>2</o:Revision>")
         sb.Append("<o:TotalTime>0</o:TotalTime>")
-        ' Date.Now is turned into text in the current culture's format.
-        sb.Append("<o:Created>" & Date.Now & "</o:Created>")
-        sb.Append("<o:LastSaved>" & Date.Now & "</o:LastSaved>")
+        ' ISO 8601 (yyyy-MM-ddTHH:mm:ss), whatever the current culture.
+        sb.Append("<o:Created>" & Date.Now.ToString("s") & "</o:Created>")
+        sb.Append("<o:LastSaved>" & Date.Now.ToString("s") & "</o:LastSaved>")
         ' This count is fixed and not taken from the generated content.
         sb.Append("<o:CharactersWithSpaces>28406</o:CharactersWithSpaces>")
         sb.Append("<o:Version>11.8106</o:Version>")
@@ -614,7 +615,7 @@ Public Class frmDOC
         sb.Append("<w:rPr>")
         sb.Append("<w:sz w:val=""72""/>")
         sb.Append("</w:rPr>")
-        sb.Append("<w:t>" & Me.cboDB.Text & "</w:t>")
+        sb.Append("<w:t>" & System.Security.SecurityElement.Escape(Me.cboDB.Text) & "</w:t>")
         sb.Append("</w:r>")
         sb.Append("</w:p>")
         For i As Integer = 0 To 3
@@ -708,9 +709,11 @@ Public Class frmDOC
         sbTOC.Append("</w:r>")
         sbTOC.Append("</w:p>" & vbCrLf)
 
-        ' Counts tables handled so far. 1 means the first table, which has no earlier table to
-        ' close.
+        ' Counts ticked tables handled so far, for the progress bar.
         Dim docCnt As Integer = 0
+        ' True while a table heading and its w:tbl are written and not yet closed.
+        Dim tblOpen As Boolean = False
+        Me.ToolStripProgressBar1.Visible = True
         For i As Integer = 0 To (Me.dv.Rows.Count - 1)
             If Me.dv.Rows(i).Cells(0).Value = LightStatus.TurnedOn Then
                 docCnt += 1
@@ -727,6 +730,11 @@ Public Class frmDOC
                         cn.ConnectionString = TOOL.DB.ConnectionString(Me.cboDB.Text)
                         cn.Open()
                     Catch ex As Exception
+                        ' Nothing is written when the database cannot be opened.
+                        MsgBox(ex.Message, MsgBoxStyle.Exclamation, Me.Text)
+                        Me.ToolStripStatusLabel1.Text = ""
+                        Me.ToolStripProgressBar1.Visible = False
+                        Exit Sub
                     End Try
                     sqlTXT = ""
                     ' The same version test as for the table list chooses between catalog views
@@ -835,6 +843,7 @@ Public Class frmDOC
                         sqlTXT += " and oi.xtype='PK'"
                         sqlTXT += " ) ik on ik.id = o.id and ik.colid = c.colid"
                         sqlTXT += " where o.id = object_id(QUOTENAME(@TBL)) and OBJECTPROPERTY(o.id, N'IsUserTable') = 1"
+                        sqlTXT += " order by c.colid"
                     End If
                     Using cm As New SqlClient.SqlCommand()
                         With cm
@@ -855,10 +864,11 @@ Public Class frmDOC
                                 ' nothing to the document.
                                 If acnt = 0 Then
                                     ' シートが切り替わるので Section 分割
-                                    If docCnt <> 1 Then
+                                    If tblOpen Then
                                         sbDOC.Append("</w:tbl>" & vbCrLf)
                                         sbDOC.Append("</wx:sub-section>" & vbCrLf)
                                     End If
+                                    tblOpen = True
                                     sbDOC.Append("<wx:sub-section>")
                                     sbDOC.Append("<w:p wsp:rsidR=""00AB1116"" wsp:rsidRDefault=""00AB1116"" wsp:rsidP=""00AB1116"">")
                                     sbDOC.Append("<w:pPr>")
@@ -881,12 +891,12 @@ Public Class frmDOC
                                     sbDOC.Append("<w:t>")
                                     ' The heading takes the name from the grid row, the same name
                                     ' the query was filtered by through @TBL.
-                                    sbDOC.Append(Me.dv.Rows(i).Cells(テーブル名.Index).Value)
+                                    sbDOC.Append(System.Security.SecurityElement.Escape(Me.dv.Rows(i).Cells(テーブル名.Index).Value))
                                     ' The table description is appended in brackets only when one
                                     ' exists. For example, a table Orders with description 受注
                                     ' becomes "Orders(受注)".
                                     If Not IsDBNull(dr.Item("テーブル説明")) Then
-                                        sbDOC.Append("(" & TOOL.GetDbNull(dr.Item("テーブル説明"), "", "", True) & ")")
+                                        sbDOC.Append("(" & System.Security.SecurityElement.Escape(TOOL.GetDbNull(dr.Item("テーブル説明"), "", "", True)) & ")")
                                     End If
                                     sbDOC.Append("</w:t>")
                                     sbDOC.Append("</w:r>")
@@ -1179,7 +1189,7 @@ Public Class frmDOC
                                 sbDOC.Append("<w:sz w:val=""20""/>")
                                 sbDOC.Append("</w:rPr>")
                                 sbDOC.Append("<w:t>")
-                                sbDOC.Append(TOOL.GetDbNull(dr.Item("FLD"), "", "", True))
+                                sbDOC.Append(System.Security.SecurityElement.Escape(TOOL.GetDbNull(dr.Item("FLD"), "", "", True)))
                                 sbDOC.Append("</w:t>")
                                 sbDOC.Append("</w:r>")
                                 sbDOC.Append("</w:p>")
@@ -1202,7 +1212,7 @@ Public Class frmDOC
                                 sbDOC.Append("<w:sz w:val=""20""/>")
                                 sbDOC.Append("</w:rPr>")
                                 sbDOC.Append("<w:t>")
-                                sbDOC.Append(TOOL.GetDbNull(dr.Item("TYP"), "", "", True))
+                                sbDOC.Append(System.Security.SecurityElement.Escape(TOOL.GetDbNull(dr.Item("TYP"), "", "", True)))
                                 sbDOC.Append("</w:t>")
                                 sbDOC.Append("</w:r>")
                                 sbDOC.Append("</w:p>")
@@ -1280,7 +1290,7 @@ Public Class frmDOC
                                 sbDOC.Append("<w:sz w:val=""20""/>")
                                 sbDOC.Append("</w:rPr>")
                                 sbDOC.Append("<w:t>")
-                                sbDOC.Append(TOOL.GetDbNull(dr.Item("照合順序"), "", "", True))
+                                sbDOC.Append(System.Security.SecurityElement.Escape(TOOL.GetDbNull(dr.Item("照合順序"), "", "", True)))
                                 sbDOC.Append("</w:t>")
                                 sbDOC.Append("</w:r>")
                                 sbDOC.Append("</w:p>")
@@ -1303,7 +1313,7 @@ Public Class frmDOC
                                 sbDOC.Append("<w:sz w:val=""20""/>")
                                 sbDOC.Append("</w:rPr>")
                                 sbDOC.Append("<w:t>")
-                                sbDOC.Append(TOOL.GetDbNull(dr.Item("規定値"), "", "", True))
+                                sbDOC.Append(System.Security.SecurityElement.Escape(TOOL.GetDbNull(dr.Item("規定値"), "", "", True)))
                                 sbDOC.Append("</w:t>")
                                 sbDOC.Append("</w:r>")
                                 sbDOC.Append("</w:p>")
@@ -1328,7 +1338,7 @@ Public Class frmDOC
                                 sbDOC.Append("<w:sz w:val=""20""/>")
                                 sbDOC.Append("</w:rPr>")
                                 sbDOC.Append("<w:t>")
-                                sbDOC.Append(TOOL.GetDbNull(dr.Item("説明"), "", "", True))
+                                sbDOC.Append(System.Security.SecurityElement.Escape(TOOL.GetDbNull(dr.Item("説明"), "", "", True)))
                                 sbDOC.Append("</w:t>")
                                 sbDOC.Append("</w:r>")
                                 sbDOC.Append("</w:p>")
@@ -1345,8 +1355,8 @@ Public Class frmDOC
                 Me.ToolStripProgressBar1.Value = CInt((docCnt * 100) / TBLCNT)
             End If
         Next i
-        ' Closes the last table only when at least one table was processed.
-        If docCnt <> 0 Then
+        ' Closes the last table only when one was written.
+        If tblOpen Then
             sbDOC.Append("</w:tbl>" & vbCrLf)
             sbDOC.Append("</wx:sub-section>" & vbCrLf)
         End If
@@ -1380,14 +1390,15 @@ Public Class frmDOC
                 Try
                     ' Encoding.UTF8 writes a byte order mark before the declaration. False
                     ' overwrites an existing file, which the dialog has already confirmed.
-                    Dim sw As New System.IO.StreamWriter(sfd.FileName, False, System.Text.Encoding.UTF8)
-                    sw.Write(sb.ToString)
-                    sw.Write(sbTOC.ToString)
-                    sw.Write(sbDOC.ToString)
-                    ' Keep this order: header and cover page, contents page, table pages, closing
-                    ' tags.
-                    sw.Write(sbTitle.ToString)
-                    sw.Close()
+                    Using sw As New System.IO.StreamWriter(sfd.FileName, False, System.Text.Encoding.UTF8)
+                        sw.Write(sb.ToString)
+                        sw.Write(sbTOC.ToString)
+                        sw.Write(sbDOC.ToString)
+                        ' Keep this order: header and cover page, contents page, table pages,
+                        ' closing tags.
+                        sw.Write(sbTitle.ToString)
+                        sw.Close()
+                    End Using
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Exclamation)
                 End Try

@@ -115,6 +115,9 @@ Public Class frmLOGIN
                             End If
                         Next
 
+                        ' No zero byte (both length bytes set): the text follows the 0x05 and the
+                        ' two-byte length.
+                        If startOffSet = receiveBytes.Length Then startOffSet = 2
                         If (startOffSet > 0) Then
                             Dim decoded As String = Encoding.Default.GetString(receiveBytes, startOffSet + 1, receiveBytes.Length - startOffSet - 1)
 
@@ -212,6 +215,8 @@ Public Class frmLOGIN
     Private Sub cboSQLServer_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles cboSQLServer.DrawItem
 
         Dim cbo As ComboBox = CType(sender, ComboBox)
+        ' -1 comes when there is no item to draw (no selection, or an empty list).
+        If e.Index < 0 Then Exit Sub
 
         ' 描画するフォントの準備
         Dim ft As New Font(e.Font.FontFamily, 8)
@@ -239,7 +244,9 @@ Public Class frmLOGIN
         ' 領域の指定
         Dim vrect As New Rectangle(2, e.Bounds.Top + 2, 60, e.Bounds.Height - 4)
         ' 指定された色で，四角形の内部全体を描画
-        e.Graphics.FillRectangle(New SolidBrush(brushColor), vrect)
+        Using br As New SolidBrush(brushColor)
+            e.Graphics.FillRectangle(br, vrect)
+        End Using
         ' 文字を描画する
         ' ※必要なら Brushes を他の色に変えてもよい
         e.Graphics.DrawString(str, _
@@ -254,6 +261,7 @@ Public Class frmLOGIN
             New RectangleF(e.Bounds.X + vrect.Width + 2, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
 
         e.DrawFocusRectangle()
+        ft.Dispose()
 
     End Sub
 

@@ -66,52 +66,58 @@ Public Class frmTABLE
 
         oConnection = New SqlConnection()
         oCommand = New SqlCommand()
-        oConnection.ConnectionString = DB.ConnectionString(cboDB.Text)
-        oConnection.Open()
-        ' The same "09" check picks the query. In this branch, tables shipped with the server and
-        ' tables carrying the microsoft_database_tools_support extended property are left out of
-        ' the list.
-        If oConnection.ServerVersion.StartsWith("09") Then
-            '2005
-            strSQL &= "select tbl.name AS name"
-            strSQL &= " FROM sys.tables AS tbl"
-            strSQL &= " WHERE"
-            strSQL &= " (CAST("
-            strSQL &= "  case "
-            strSQL &= "     when tbl.is_ms_shipped = 1 then 1"
-            strSQL &= "     when ("
-            strSQL &= "         select "
-            strSQL &= "             major_id "
-            strSQL &= "         from "
-            strSQL &= "             sys.extended_properties "
-            strSQL &= "         where "
-            strSQL &= "             major_id = tbl.object_id and "
-            strSQL &= "             minor_id = 0 and "
-            strSQL &= "             class = 1 and "
-            strSQL &= "             name = N'microsoft_database_tools_support') "
-            strSQL &= "         is not null then 1"
-            strSQL &= "     else 0"
-            strSQL &= " end          "
-            strSQL &= "              AS bit)=0)"
-            strSQL &= " ORDER BY tbl.name asc"
+        Try
+            oConnection.ConnectionString = DB.ConnectionString(cboDB.Text)
+            oConnection.Open()
+            ' The same "09" check picks the query. In this branch, tables shipped with the server
+            ' and tables carrying the microsoft_database_tools_support extended property are left
+            ' out of the list.
+            If oConnection.ServerVersion.StartsWith("09") Then
+                '2005
+                strSQL &= "select tbl.name AS name"
+                strSQL &= " FROM sys.tables AS tbl"
+                strSQL &= " WHERE"
+                strSQL &= " (CAST("
+                strSQL &= "  case "
+                strSQL &= "     when tbl.is_ms_shipped = 1 then 1"
+                strSQL &= "     when ("
+                strSQL &= "         select "
+                strSQL &= "             major_id "
+                strSQL &= "         from "
+                strSQL &= "             sys.extended_properties "
+                strSQL &= "         where "
+                strSQL &= "             major_id = tbl.object_id and "
+                strSQL &= "             minor_id = 0 and "
+                strSQL &= "             class = 1 and "
+                strSQL &= "             name = N'microsoft_database_tools_support') "
+                strSQL &= "         is not null then 1"
+                strSQL &= "     else 0"
+                strSQL &= " end          "
+                strSQL &= "              AS bit)=0)"
+                strSQL &= " ORDER BY tbl.name asc"
 
-        Else
-            '2000
-            strSQL &= "select o.name"
-            strSQL &= " from sysobjects o"
-            strSQL &= " where OBJECTPROPERTY(o.id, N'IsUserTable') = 1"
-        End If
-        With oCommand '*** SQLコマンドの設定
-            .CommandText = strSQL
-            .CommandType = CommandType.Text
-            .Connection = oConnection
-        End With
-        oReader = oCommand.ExecuteReader
-        Do While oReader.Read '*** データがある間は繰り返し処理
-            cboTABLE.Items.Add(TOOL.GetDbNull(oReader!name))
-        Loop
-        oReader.Close()
-        oConnection.Close()
+            Else
+                '2000
+                strSQL &= "select o.name"
+                strSQL &= " from sysobjects o"
+                strSQL &= " where OBJECTPROPERTY(o.id, N'IsUserTable') = 1"
+            End If
+            With oCommand '*** SQLコマンドの設定
+                .CommandText = strSQL
+                .CommandType = CommandType.Text
+                .Connection = oConnection
+            End With
+            oReader = oCommand.ExecuteReader
+            Do While oReader.Read '*** データがある間は繰り返し処理
+                cboTABLE.Items.Add(TOOL.GetDbNull(oReader!name))
+            Loop
+            oReader.Close()
+            oConnection.Close()
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Me.Text)
+        Finally
+            oConnection.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' Fxボタン
@@ -179,7 +185,7 @@ Public Class frmTABLE
                     ' base type, while usrt still supplies the declared type name for TYP.
                     strSQL &= " LEFT OUTER JOIN sys.types AS baset ON baset.user_type_id = clmns.system_type_id and baset.user_type_id = baset.system_type_id"
                     strSQL &= " WHERE tbl.name = @TableName"
-                    strSQL &= " ORDER BY tbl.name"
+                    strSQL &= " ORDER BY clmns.column_id"
                 Else
                     strSQL &= "select o.name TBL,c.name FLD,t.name TYP,"
                     strSQL &= " c.xprec [precision],"
@@ -198,6 +204,7 @@ Public Class frmTABLE
                     ' spaces or symbols. The name travels as a parameter, never as SQL text.
                     strSQL &= " where o.id = object_id(QUOTENAME(@TableName))"
                     strSQL &= " and OBJECTPROPERTY(o.id, N'IsUserTable') = 1"
+                    strSQL &= " order by c.colid"
                 End If
                 Using oCommand As New SqlCommand
                     With oCommand '*** SQLコマンドの設定

@@ -12,6 +12,7 @@ CREATE INDEX customer_name ON customer (name);
 COMMENT ON TABLE customer IS 'Customers';
 COMMENT ON COLUMN customer.name IS 'Customer name';
 COMMENT ON COLUMN customer.rank IS 'Rank code';
+COMMENT ON COLUMN customer.points IS 'Points < 100 & over';
 
 CREATE TABLE orders (
   order_id int PRIMARY KEY,

@@ -55,6 +55,10 @@ Public Class FormTests
             Dim found = f.cboSQLServer.Items.Cast(Of frmLOGIN.SQLComboItem)().ToDictionary(Function(i) i.ServerName, Function(i) i.Version)
             Assert.StartsWith("9.", found(Server2005))
             Assert.StartsWith("8.", found(Server2000))
+            ' Owner drawing asked for no item (index -1), as with no selection.
+            Using g = f.CreateGraphics()
+                GetType(ComboBox).GetMethod("OnDrawItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.cboSQLServer, {New DrawItemEventArgs(g, f.Font, f.cboSQLServer.ClientRectangle, -1, DrawItemState.None)})
+            End Using
 
             f.cboSQLServer.SelectedIndex = f.cboSQLServer.Items.IndexOf(f.cboSQLServer.Items.Cast(Of frmLOGIN.SQLComboItem)().First(Function(i) i.ServerName = Server2000))
             f.opt認証2.Checked = True
@@ -105,6 +109,12 @@ Public Class FormTests
             f.btnFind.PerformClick()
             Assert.Equal({"orders.amount decimal(10,2) 9", "orders.customer_id int 4", "orders.note nvarchar(200) 200", "orders.order_id int 4", "orders.ordered_at datetime 8"}, Lines(f.txtCopy.Text))
             Assert.Equal("orders", Settings.TABLEテーブル)
+            ' A database that cannot be opened (the sign-in changed in 接続設定) shows the error.
+            Settings.認証 = 2
+            Settings.PASS = "wrong"
+            f.cboDB.SelectedItem = "master"
+            Assert.Contains("password authentication failed", d.Messages.Last())
+            Assert.Empty(f.cboTABLE.Items)
             f.Close()
         End Using
     End Sub
@@ -195,6 +205,12 @@ Public Class FormTests
             ClickCell(f.dv, 0, rows("orders").Index)
             ClickCell(f.dv, 0, rows("orders").Index)
             Assert.Equal(frmDOC.LightStatus.TurnedOn, rows("customer").Cells(0).Value)
+            ' The database cannot be opened now (the sign-in changed in 接続設定): the error, no file.
+            Settings.PASS = "wrong"
+            f.btnDOC.PerformClick()
+            Assert.Contains("password authentication failed", d.Messages.Last())
+            Assert.False(IO.File.Exists(file))
+            Settings.PASS = "StandIn2005"
             f.btnDOC.PerformClick()
             f.Close()
         End Using
@@ -212,6 +228,7 @@ Public Class FormTests
         Assert.Equal("nvarchar", byName("name")(2))
         Assert.Equal("50", byName("name")(3))
         Assert.Equal("Customer name", byName("name")(7))
+        Assert.Equal("Points < 100 & over", byName("points")(7))
         Assert.Equal("✓", byName("rank")(4))
         Assert.Equal("　", byName("points")(4))
         Assert.Contains("abc", byName("rank")(6))
