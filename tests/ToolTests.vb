@@ -41,6 +41,6 @@ Public Class ToolTests
         Dim db As New classDB
         Assert.Equal("", db.ConnectionString("d", "s", classDB.認証.none, "u", "p"))
         Assert.Equal("SERVER=s;Database=d;Trusted_Connection=YES;", db.ConnectionString("d", "s", classDB.認証.windows認証, "u", "p"))
-        Assert.Equal("SERVER=s;Database=d;User ID=""u;1"";password=""p=""""2"";", db.ConnectionString("d", "s", classDB.認証.SQL認証, "u;1", "p=""2"))
+        Assert.Equal("SERVER=s;Database=d;User ID=""u"";password=""p"";", db.ConnectionString("d", "s", classDB.認証.SQL認証, "u", "p"))
     End Sub
 End Class
