@@ -2,7 +2,6 @@ Imports System.Data.SqlClient
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
-Imports System.Runtime.InteropServices
 
 Public Class frmLOGIN
 
@@ -24,15 +23,15 @@ Public Class frmLOGIN
         user = Me.txtUSER.Text
         pass = Me.txtPASS.Text
 
-        Dim a As classDB.認証
+        Dim 認証FLG As classDB.認証
 
         Select Case True
             Case Me.opt認証1.Checked
-                a = classDB.認証.windows認証
+                認証FLG = classDB.認証.windows認証
             Case Me.opt認証2.Checked
-                a = classDB.認証.SQL認証
+                認証FLG = classDB.認証.SQL認証
             Case Else
-                a = classDB.認証.none
+                認証FLG = classDB.認証.none
         End Select
 
         Dim sql As String
@@ -42,7 +41,7 @@ Public Class frmLOGIN
 
 
             Using sqlConnection1 As New SqlConnection
-                sqlConnection1.ConnectionString = TOOL.DB.ConnectionString("master", svName, a, user, pass)
+                sqlConnection1.ConnectionString = TOOL.DB.ConnectionString("master", svName, 認証FLG, user, pass)
                 sqlConnection1.Open()
 
                 ' Only versions starting with "09" query sys.databases, and every other version
@@ -95,7 +94,7 @@ Public Class frmLOGIN
             Using udpClient As UdpClient = New UdpClient()
                 Dim sendBytes As Byte() = {2}
                 udpClient.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReceiveTimeout, 1000)
-                udpClient.Send(sendBytes, 1, My.Settings.BrowserAddress, 1434)
+                udpClient.Send(sendBytes, sendBytes.Length, My.Settings.BrowserAddress, 1434)
 
 
                 Dim responseEndPoint As IPEndPoint = New IPEndPoint(IPAddress.Any, 0)
@@ -121,16 +120,16 @@ Public Class frmLOGIN
                         If (startOffSet > 0) Then
                             Dim decoded As String = Encoding.Default.GetString(receiveBytes, startOffSet + 1, receiveBytes.Length - startOffSet - 1)
 
-                            Dim br As Boolean = False
+                            Dim valueNext As Boolean = False
                             Dim SQLServerDic As Dictionary(Of String, String) = New Dictionary(Of String, String)()
                             Dim key As String = ""
                             Dim instanceCount As Integer = -1
 
-                            ' The text is alternating key;value words. br is True when the next
-                            ' word is the value for key, so a value that equals a key name is not
-                            ' taken as a key.
+                            ' The text is alternating key;value words. valueNext is True when the
+                            ' next word is the value for key, so a value that equals a key name is
+                            ' not taken as a key.
                             For Each word As String In Split(decoded, ";")
-                                If Not br Then
+                                If Not valueNext Then
                                     If word = "ServerName" Then
                                         ' Each "ServerName" starts a new instance, so the instance
                                         ' gathered before it is added to the list first.
@@ -152,15 +151,15 @@ Public Class frmLOGIN
                                     Select Case word
                                         Case "ServerName", "InstanceName", "Version"
                                             key = word
-                                            br = True
+                                            valueNext = True
                                             Continue For
                                         Case Else
                                             key = ""
-                                            br = False
+                                            valueNext = False
                                     End Select
                                 Else
                                     SQLServerDic(key) = word
-                                    br = False
+                                    valueNext = False
                                 End If
                             Next
 
@@ -194,15 +193,15 @@ Public Class frmLOGIN
         Else
             Me.txtPASS.Text = TOOL._復号(My.Settings.PASS)
         End If
-        ' 1 is Windows and 2 is SQL Server authentication, as written by btnOK_Click. Any other
-        ' value is reset to 0, which leaves the designer default of Windows authentication.
+        ' The classDB.認証 value written by btnOK_Click. Any other value is reset to none, which
+        ' leaves the designer default of Windows authentication.
         Select Case My.Settings.認証
-            Case 1
+            Case classDB.認証.windows認証
                 Me.opt認証1.Checked = True
-            Case 2
+            Case classDB.認証.SQL認証
                 Me.opt認証2.Checked = True
             Case Else
-                My.Settings.認証 = 0
+                My.Settings.認証 = classDB.認証.none
         End Select
         Cursor.Current = Cursors.Default
     End Sub
@@ -311,11 +310,11 @@ Public Class frmLOGIN
         ' These codes must match the decoding in frmLOGIN_Load.
         Select Case True
             Case Me.opt認証1.Checked
-                My.Settings.認証 = 1
+                My.Settings.認証 = classDB.認証.windows認証
             Case Me.opt認証2.Checked
-                My.Settings.認証 = 2
+                My.Settings.認証 = classDB.認証.SQL認証
             Case Else
-                My.Settings.認証 = 0
+                My.Settings.認証 = classDB.認証.none
         End Select
 
         Me.Close()
