@@ -160,10 +160,10 @@ Public Class frmDOC
                             .Rows(.RowCount - 1).Cells(0).Value = LightStatus.TurnedOff
                             ' Only the tick cell is editable; the other columns are read-only.
                             .Rows(.RowCount - 1).Cells(0).ReadOnly = False
-                            .Rows(.RowCount - 1).Cells(1).Value = TOOL.GetDbNull(dr.Item("name"), "", "", True)
-                            .Rows(.RowCount - 1).Cells(2).Value = TOOL.GetDbNull(dr.Item("create_date"), "yyyy/MM/dd HH:mm:ss", "", True)
-                            .Rows(.RowCount - 1).Cells(3).Value = TOOL.GetDbNull(dr.Item("modify_date"), "yyyy/MM/dd HH:mm:ss", "", True)
-                            .Rows(.RowCount - 1).Cells(4).Value = TOOL.GetDbNull(dr.Item("Description"), "", "", True)
+                            .Rows(.RowCount - 1).Cells(テーブル名.Index).Value = TOOL.GetDbNull(dr.Item("name"), "", "", True)
+                            .Rows(.RowCount - 1).Cells(作成日.Index).Value = TOOL.GetDbNull(dr.Item("create_date"), "yyyy/MM/dd HH:mm:ss", "", True)
+                            .Rows(.RowCount - 1).Cells(修正日.Index).Value = TOOL.GetDbNull(dr.Item("modify_date"), "yyyy/MM/dd HH:mm:ss", "", True)
+                            .Rows(.RowCount - 1).Cells(説明.Index).Value = TOOL.GetDbNull(dr.Item("Description"), "", "", True)
                         End With
                     End While
                     dr.Close()
@@ -181,7 +181,7 @@ Public Class frmDOC
     ''' </summary>
     Private Sub btnALL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnALL.Click, btnKai.Click
         ' ON OFF FLG
-        Dim flg As Boolean = If(DirectCast(sender, Button).Name = "btnALL", True, False)
+        Dim flg As Boolean = (DirectCast(sender, Button).Name = "btnALL")
         For i As Integer = 0 To (Me.dv.RowCount - 1)
             If flg = True Then
                 Me.dv.Rows(i).Cells(0).Value = LightStatus.TurnedOn
@@ -717,7 +717,7 @@ Public Class frmDOC
         For i As Integer = 0 To (Me.dv.Rows.Count - 1)
             If Me.dv.Rows(i).Cells(0).Value = LightStatus.TurnedOn Then
                 docCnt += 1
-                Dim TBL As String = Me.dv.Rows(i).Cells(1).Value
+                Dim TBL As String = Me.dv.Rows(i).Cells(テーブル名.Index).Value
                 '' プログレスバー表示
                 Me.ToolStripStatusLabel1.Text = TBL
                 ' The loop runs on the UI thread; Refresh repaints the status strip so the current
@@ -1415,9 +1415,6 @@ Public Class frmDOC
 
         ' Saved so the next load selects this database again.
         My.Settings.DOC最終デバイス = Me.cboDB.SelectedItem
-    End Sub
-
-    Private Sub wd()
     End Sub
 
 End Class

@@ -30,8 +30,6 @@ Public Class frmSP
                     While dr.Read
                         cboDB.Items.Add(GetDbNull(dr("name"), "", "", True))
                     End While
-                    While dr.Read
-                    End While
                     dr.Close()
                 End Using
                 conn.Close()
@@ -100,8 +98,6 @@ Public Class frmSP
                     dr = cm.ExecuteReader
                     While dr.Read
                         cboSP.Items.Add(GetDbNull(dr("name"), "", "", True))
-                    End While
-                    While dr.Read
                     End While
                     dr.Close()
                 End Using

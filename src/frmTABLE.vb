@@ -32,8 +32,6 @@ Public Class frmTABLE
                     Do While oReader.Read '*** データがある間は繰り返し処理
                         cboDB.Items.Add(TOOL.GetDbNull(oReader!name))
                     Loop
-                    Do
-                    Loop While oReader.Read
                     oReader.Close()
                 End Using
                 oConnection.Close()
@@ -61,8 +59,6 @@ Public Class frmTABLE
         Dim oCommand As SqlCommand
         Dim oReader As SqlDataReader
         Dim strSQL As String = ""
-        Dim strPara As String = ""
-        Dim strTable As String = ""
 
         oConnection = New SqlConnection()
         oCommand = New SqlCommand()

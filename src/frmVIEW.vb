@@ -35,8 +35,6 @@ Public Class frmVIEW
                     While Reader.Read
                         cboDB.Items.Add(GetDbNull(Reader.Item("name"), "", "", True))
                     End While
-                    Do
-                    Loop While Reader.Read
 
                     Reader.Close()
                 End Using
@@ -121,8 +119,6 @@ Public Class frmVIEW
                     While Reader.Read
                         cboVIEW.Items.Add(GetDbNull(Reader.Item("name"), "", "", True))
                     End While
-                    Do
-                    Loop While Reader.Read
 
                     Reader.Close()
                 End Using
